@@ -1,0 +1,33 @@
+#region app HumanPlayer
+namespace sydevik.memoryLib
+{
+#region app HumanPlayer.firstBlock
+  /// <summary>
+  /// The name is set only by the constructor; the class exposes no setter, so it stays fixed unless
+  /// a subclass writes m_name.
+  /// </summary>
+  public class HumanPlayer :IMemoryPlayer {
+    protected string m_name;
+    public string name{
+      get{
+        return m_name;
+      }
+    }
+
+    public HumanPlayer ( string name ){
+      m_name = name;
+    }
+    #endregion
+
+    public void yourTurn (){
+      return;
+    }
+
+    public bool isHuman(){
+      return true;
+    }
+  };
+};
+#endregion
+
+/* END OF FILE HumanPlayer.cs  */
