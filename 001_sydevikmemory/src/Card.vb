@@ -26,7 +26,7 @@ Public Class Card : Inherits System.Windows.Forms.CheckBox
 		Me.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
 		m_data = data
 		' The thumbnail is made once, at the size the card has when it is created.
-		If m_cardType = cardData.e_cardType.Picture AndAlso CType(m_data, cardDataPicture).image IsNot Nothing Then
+		If m_cardType = cardData.e_cardType.imgCard AndAlso CType(m_data, cardDataPicture).image IsNot Nothing Then
 			Dim aborting As New System.Drawing.Image.GetThumbnailImageAbort(AddressOf makeTB)
 			m_faceImg = CType(m_data, cardDataPicture).image.GetThumbnailImage(Me.Width, Me.Height, aborting, System.IntPtr.Zero)
 		End If
@@ -52,9 +52,9 @@ Public Class Card : Inherits System.Windows.Forms.CheckBox
 		' Image and Text must be set before the base paint draws them.
 		If Me.Checked OrElse m_revealed Then
 			Me.Image = Nothing
-			If m_cardType = cardData.e_cardType.Picture AndAlso m_faceImg IsNot Nothing Then
+			If m_cardType = cardData.e_cardType.imgCard AndAlso m_faceImg IsNot Nothing Then
 				Me.BackgroundImage = m_faceImg
-			ElseIf m_cardType = cardData.e_cardType.String Then
+			ElseIf m_cardType = cardData.e_cardType.stringCard Then
 				Me.Text = CType(m_data, cardDataString).str()
 			Else
 				Me.Text = "N/A"

@@ -53,7 +53,7 @@ Public Class FMemoryMain
         AddHandler m_AIStats.mistakesObservedUpdated, AddressOf mistakesUpdated
         m_AIStats.join(MemoryBoard1)
         m_AIPlayer.setBoard(MemoryBoard1)
-        If File.Exists("gameOptions.txt") Then
+        If File.Exists("gameoptions.txt") Then
             Dim fs As Stream = File.Open("gameoptions.txt", FileMode.Open)
             Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(gameOptions))
             m_options = CType(xs.Deserialize(fs), gameOptions)
@@ -118,7 +118,7 @@ Public Class FMemoryMain
     End Sub
     Protected Sub cardSelected(ByVal c As Card, ByVal cardNumber As Integer)
         Dim cd As cardData = DirectCast(c.getData(), cardData)
-        If cd.cardType = cardData.e_cardType.icaPicture Then
+        If cd.cardType = cardData.e_cardType.imgCard Then
             PBSelectedCard.Image = DirectCast(cd, cardDataPicture).image
             PBDownBorder.Location = New Point(PBDownBorder.Location.X, PBSelectedCard.Bottom)
             PBDownBorder.Width = PBSelectedCard.Width

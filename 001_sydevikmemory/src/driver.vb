@@ -5,6 +5,7 @@ Public Class driver
 	<STAThread()> Public Shared Sub main()
 		Dim splash1 As New splash
 		splash1.Show()
+		System.Windows.Forms.Application.DoEvents()
 		System.Threading.Thread.Sleep(4000)
 		splash1.Hide()
 		splash1.Dispose()
