@@ -22,7 +22,7 @@ Public Class BuilderTests
     End Sub
 
     <Fact> Public Sub gameBuilderSavesADeckThatFileOpenPlays()
-        Dim wide As String = picture(672, 336), small As String = picture(100, 50)
+        Dim wide As String = picture(672, 336), tall As String = picture(200, 672), small As String = picture(100, 50)
         Dim deckFile As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".mem")
         Using g As New gameBuilder.gameBuilder
             g.Show()
@@ -34,14 +34,15 @@ Public Class BuilderTests
             Assert.Same(kept, entries(g.PItems)(0))
             Assert.Equal({"0", "0"}, entries(g.PItems).Select(Function(e) e.TBValue.Text))
 
-            answering(Sub(d) chooseFile(d, """" & wide & """ """ & small & """"), Sub() g.BAddMultiPics.PerformClick())
+            answering(Sub(d) chooseFile(d, """" & wide & """ """ & tall & """ """ & small & """"), Sub() g.BAddMultiPics.PerformClick())
             Dim cards As dataEntry() = entries(g.PItems)
-            Assert.Equal({"0", "0", "1", "1"}, cards.Select(Function(e) e.TBValue.Text))
+            Assert.Equal({"0", "0", "1", "1", "2", "2"}, cards.Select(Function(e) e.TBValue.Text))
             Assert.Equal(New Size(336, 168), cards(1).PBImgRep.Image.Size)
-            Assert.Equal(New Size(100, 50), cards(2).PBImgRep.Image.Size)
+            Assert.Equal(New Size(100, 336), cards(2).PBImgRep.Image.Size)
+            Assert.Equal(New Size(100, 50), cards(5).PBImgRep.Image.Size)
 
             g.BAdd1.PerformClick()
-            Dim sun As dataEntry() = entries(g.PItems).Skip(4).ToArray()
+            Dim sun As dataEntry() = entries(g.PItems).Skip(6).ToArray()
             ' a card's picture box loads one picture, and its X clears it
             answering(Sub(d) chooseFile(d, small), Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(sun(0).PBImgRep, {EventArgs.Empty}))
             Assert.NotNull(sun(0).PBImgRep.Image)
@@ -58,7 +59,7 @@ Public Class BuilderTests
             Assert.Equal("built", f.LName.Text)
             Assert.Equal("by the builder", f.LDescription.Text)
             Dim dealt As cardData() = f.MemoryBoard1.cards(False).Select(Function(c) c.getData()).ToArray()
-            Assert.Equal(4, dealt.OfType(Of cardDataPicture).Count())
+            Assert.Equal(6, dealt.OfType(Of cardDataPicture).Count())
             Assert.Equal({"sun", "sun"}, dealt.OfType(Of cardDataString).Select(Function(c) c.str()))
         End Using
     End Sub

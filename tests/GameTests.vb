@@ -157,11 +157,13 @@ Public Class GameTests
         End Using
     End Sub
 
-    <Fact> Public Sub aboutOpensAndClosesWithOK()
+    <Fact> Public Sub aboutOpensAndClosesWithOKAndExitEnds()
         Using f As FMemoryMain = newMain()
             Dim seen As List(Of Form) = answering(Sub(d) CType(d, FAbout).BOK.PerformClick(), Sub() f.MIAbout.PerformClick())
             Assert.Equal("About", seen.Single().Text)
             Assert.False(seen.Single().Visible)
+            f.MIExit.PerformClick()
+            Assert.False(f.Visible)
         End Using
     End Sub
 
