@@ -10,7 +10,7 @@ Namespace Global.bLicense
 		''' <summary>
 		''' The licence's data as text, which the signature covers.
 		''' </summary>
-		<XmlIgnore()> Public ReadOnly Property licenseData() As String
+		Public ReadOnly Property licenseData() As String
 			Get
 				Return "registered=" & registered.ToString()
 			End Get
