@@ -8,7 +8,7 @@ Imports sydevik.gameBuilder
 ''' </summary>
 Public Class BuilderTests
     Function picture(ByVal width As Integer, ByVal height As Integer) As String
-        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".bmp")
+        Dim file As String = tempFile(".bmp")
         Call New Bitmap(width, height).Save(file, Imaging.ImageFormat.Bmp)
         Return file
     End Function
@@ -23,7 +23,7 @@ Public Class BuilderTests
 
     <Fact> Public Sub gameBuilderSavesADeckThatFileOpenPlays()
         Dim wide As String = picture(672, 336), tall As String = picture(200, 672), small As String = picture(100, 50)
-        Dim deckFile As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".mem")
+        Dim deckFile As String = tempFile(".mem")
         Using g As New gameBuilder.gameBuilder
             g.Show()
             g.BAdd1.PerformClick()
@@ -65,7 +65,7 @@ Public Class BuilderTests
     End Sub
 
     <Fact> Public Sub gameBuilderPanelKeepsItsColumnsPairedAndSavesAValidDeck()
-        Dim deckFile As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".mem")
+        Dim deckFile As String = tempFile(".mem")
         Using host As New Form, p As New gameBuilderPanel
             host.Controls.Add(p)
             host.Show()

@@ -79,13 +79,10 @@ Public Class GameTests
             Assert.Equal("2", f.LPlayer1Score.Text)
             Assert.False(a(0).Enabled OrElse a(1).Enabled)
             Assert.Equal("Player 2 Make your move...", f.LUserMsgs.Text)
-            Dim seen As List(Of Form) = answering(Sub(d) d.Close(), Sub()
-                                                                         b(0).selectCard()
-                                                                         b(1).selectCard()
-                                                                     End Sub)
+            Dim winner As String = takeLastPair(b)
             Assert.Equal("2", f.LPlayer2Score.Text)
             ' a tie goes to the lower-numbered player
-            Assert.Equal("The winner is Player 1", message(seen.Single()))
+            Assert.Equal("The winner is Player 1", winner)
         End Using
     End Sub
 
@@ -102,11 +99,7 @@ Public Class GameTests
             Assert.Same(CType(a(0).getData(), cardDataPicture).image, f.PBSelectedCard.Image)
             a(1).selectCard()
             Assert.Equal("Player 1 Make your move...", f.LUserMsgs.Text)
-            Dim seen As List(Of Form) = answering(Sub(d) d.Close(), Sub()
-                                                                         b(0).selectCard()
-                                                                         b(1).selectCard()
-                                                                     End Sub)
-            Assert.Equal("The winner is Player 1", message(seen.Single()))
+            Assert.Equal("The winner is Player 1", takeLastPair(b))
             Assert.Equal("4", f.LPlayer1Score.Text)
             Assert.Equal("Game Over, click on any card to see picture...", f.LUserMsgs.Text)
             Assert.All(f.MemoryBoard1.cards(False), Sub(c) Assert.True(c.revealed AndAlso c.Enabled))
@@ -149,11 +142,7 @@ Public Class GameTests
             a(0).selectCard()
             a(1).selectCard()
             Assert.Equal("Player 2 Make your move...", f.LUserMsgs.Text)
-            Dim seen As List(Of Form) = answering(Sub(d) d.Close(), Sub()
-                                                                         b(0).selectCard()
-                                                                         b(1).selectCard()
-                                                                     End Sub)
-            Assert.Equal("The winner is Player 2", message(seen.Single()))
+            Assert.Equal("The winner is Player 2", takeLastPair(b))
         End Using
     End Sub
 

@@ -47,6 +47,13 @@ Module UI
     End Sub
 
     ''' <summary>
+    ''' A new file name in the temporary folder.
+    ''' </summary>
+    Function tempFile(ByVal extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & extension)
+    End Function
+
+    ''' <summary>
     ''' Shown, as driver.main shows it, with a new working folder for its options and licence.
     ''' </summary>
     Function newMain() As FMemoryMain
@@ -72,7 +79,7 @@ Module UI
     ''' Opens the deck through File > Open, as a user picks the .mem file.
     ''' </summary>
     Function openDeck(ByVal f As FMemoryMain, ByVal items As ArrayList) As List(Of Form)
-        Dim file As String = Path.GetFullPath(Path.GetRandomFileName() & ".mem")
+        Dim file As String = tempFile(".mem")
         Using s As Stream = IO.File.Create(file)
             Call New BinaryFormatter().Serialize(s, New cardDataCollection With {.name = "test deck", .description = "for tests", .items = items})
         End Using
@@ -88,5 +95,15 @@ Module UI
     ''' </summary>
     Function pair(ByVal f As FMemoryMain, ByVal id As Integer) As Card()
         Return f.MemoryBoard1.cards(False).Where(Function(c) c.getData().ID = id).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Selects both cards of the last pair and returns what the game-over message box says.
+    ''' </summary>
+    Function takeLastPair(ByVal cards As Card()) As String
+        Return message(answering(Sub(d) d.Close(), Sub()
+                                                        cards(0).selectCard()
+                                                        cards(1).selectCard()
+                                                    End Sub).Single())
     End Function
 End Module
