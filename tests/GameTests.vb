@@ -33,14 +33,14 @@ Public Class GameTests
 
     <Fact> Public Sub openDealsAValidDeckFaceDownAndRefusesAnInvalidOne()
         Using f As FMemoryMain = newMain()
-            Dim items As ArrayList = deck(3)
+            Dim items As ArrayList = deck(8)
             Dim order As Object() = items.ToArray()
             Assert.Single(openDeck(f, items))
             Assert.Equal("test deck", f.LName.Text)
             Assert.Equal("for tests", f.LDescription.Text)
             Assert.Equal("Select 'Start Game' to begin a new game", f.LUserMsgs.Text)
             Dim dealt As Card() = f.MemoryBoard1.cards(False)
-            Assert.Equal(6, dealt.Length)
+            Assert.Equal(16, dealt.Length)
             Assert.All(dealt, Sub(c) Assert.False(c.cardSelected))
             Assert.NotEqual(order, dealt.Select(Function(c) CObj(c.getData())).ToArray())
 
@@ -48,6 +48,10 @@ Public Class GameTests
             unpaired(3) = New cardDataString(7, "alone")
             Assert.Equal("Error: data not valid", message(openDeck(f, unpaired).Last()))
             Assert.False(memoryBoard.isValid(deck(2).GetRange(0, 3)))
+            ' a file that holds other things than cards is not made into them
+            Assert.Equal("Error: data not valid", message(openDeck(f, New ArrayList From {New Hashtable, New Hashtable}).Last()))
+            Assert.Single(openDeck(f, deck(1)))
+            Assert.Equal(2, f.MemoryBoard1.cards(False).Length)
         End Using
     End Sub
 
@@ -62,6 +66,9 @@ Public Class GameTests
     <Fact> Public Sub humanVsHumanTakesTurnsScoresPairsAndCountsMistakes()
         Using f As FMemoryMain = newMain()
             openDeck(f, deck(2))
+            f.MIHvsH.PerformClick()
+            ' a card picked in a game that is then started again is forgotten
+            pair(f, 0)(0).selectCard()
             f.MIHvsH.PerformClick()
             Assert.Equal("Player 1 Make your move...", f.LUserMsgs.Text)
             Dim a As Card() = pair(f, 0), b As Card() = pair(f, 1)

@@ -27,14 +27,21 @@ Public Class FMemoryMain
         End If
         If OpenFileDialog.ShowDialog() = DialogResult.OK Then
             ' OK button was pressed. 
-            OpenFileDialog.InitialDirectory = OpenFileDialog.FileName
+            OpenFileDialog.InitialDirectory = Path.GetDirectoryName(OpenFileDialog.FileName)
 
             Dim deckStream As Stream = OpenFileDialog.OpenFile()
             Dim serializeb As New BinaryFormatter
-            Dim cardData As cardDataCollection = CType(serializeb.Deserialize(deckStream), cardDataCollection)
-            deckStream.Close()
+            serializeb.Binder = New deckBinder
+            Dim cardData As cardDataCollection = Nothing
+            Try
+                cardData = CType(serializeb.Deserialize(deckStream), cardDataCollection)
+            Catch ex As Exception
+                ' a file that is not a deck, or holds other types than a deck's, is not valid data
+            Finally
+                deckStream.Close()
+            End Try
 
-            If sydevik.memory.memoryBoard.isValid(cardData.items) Then
+            If cardData IsNot Nothing AndAlso sydevik.memory.memoryBoard.isValid(cardData.items) Then
                 MemoryBoard1.init(cardData.items, m_options)
                 LName.Text = cardData.name
                 LDescription.Text = cardData.description
@@ -56,8 +63,14 @@ Public Class FMemoryMain
         If File.Exists("gameoptions.txt") Then
             Dim fs As Stream = File.Open("gameoptions.txt", FileMode.Open)
             Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(gameOptions))
-            m_options = CType(xs.Deserialize(fs), gameOptions)
-            fs.Close()
+            Try
+                m_options = CType(xs.Deserialize(fs), gameOptions)
+            Catch ex As InvalidOperationException
+                ' a damaged options file gives the default options
+                m_options = New gameOptions
+            Finally
+                fs.Close()
+            End Try
         Else
             m_options = New gameOptions
         End If

@@ -27,6 +27,7 @@ Public Class memoryAI : Implements IMemoryPlayer
 	End Sub
 	Public Sub New(ByVal memoryGameBoard As sydevik.memory.memoryBoard, ByVal level As Integer)
 		reset()
+		m_level = level
 		m_memoryGameBoard = memoryGameBoard
 		join(memoryGameBoard)
 	End Sub
@@ -97,7 +98,7 @@ Public Class memoryAI : Implements IMemoryPlayer
 					Exit For
 				End If
 			Next
-			If firstSelection Is Nothing Then firstSelection = validLocations(m_randomizer.Next(0, validLocations.Length - 1))
+			If firstSelection Is Nothing Then firstSelection = validLocations(m_randomizer.Next(0, validLocations.Length))
 		End If
         firstSelection.selectCard()
         System.Threading.Thread.Sleep(1000) 'just to make the game slaw
@@ -113,7 +114,7 @@ Public Class memoryAI : Implements IMemoryPlayer
                     Exit For
                 End If
             Next
-            If secondSelection Is Nothing Then secondSelection = validLocations(m_randomizer.Next(0, validLocations.Length - 1))
+            If secondSelection Is Nothing Then secondSelection = validLocations(m_randomizer.Next(0, validLocations.Length))
             secondSelection.selectCard()
         End If
         System.Threading.Thread.Sleep(1000) 'just to make the game slaw

@@ -82,7 +82,7 @@ Partial Public Class memoryBoard
         Dim c As Integer
         Dim rand As New Random
         For c = 0 To arr.Count - 2
-            swap(arr, c, rand.Next(c + 1, arr.Count - 1))
+            swap(arr, c, rand.Next(c, arr.Count))
         Next
     End Sub
     Protected Shared Sub swap(ByVal arr As ArrayList, ByVal left As Integer, ByVal right As Integer)
@@ -98,6 +98,7 @@ Partial Public Class memoryBoard
         Dim itemWidth As Integer, itemHeight As Integer
         clear()
         m_turn = -1
+        m_selected1 = Nothing
         ' Cards are dealt in list order, so shuffling must come before the layout loop.
         shuffle(m_cardDataItems)
         'reset scores
@@ -107,10 +108,10 @@ Partial Public Class memoryBoard
 			l = 0
 		Next
         m_gameOver = False
-		' Card counts missing from itemsPerLine get 6 per line, and integer division sets the
-		' number of lines.
+		' Card counts missing from itemsPerLine get 6 per line, and the number of lines counts a
+		' last, shorter line too.
 		cpl = itemsPerLine(m_cardDataItems.Count)
-		numLines = m_cardDataItems.Count \ cpl
+		numLines = (m_cardDataItems.Count + cpl - 1) \ cpl
 		wid = Me.Width : hei = Me.Height
 		' Example: the 576x360 board with 16 cards gives 4 per line and 4 lines, so the width is
 		' (576 - 5*20) \ 4 = 119 and the height is (360 - 5*20) \ 4 = 65.
@@ -261,7 +262,12 @@ Partial Public Class memoryBoard
 	Protected Sub clear()
 		m_players.Clear()
 		m_playerSolved.Clear()
+		Dim old(Me.Controls.Count - 1) As Control
+		Me.Controls.CopyTo(old, 0)
 		Me.Controls.Clear()
+		For Each ctrl As Control In old
+			ctrl.Dispose()
+		Next
 	End Sub
 	''' <summary>
 	''' Works on a copy, so the caller's list is untouched. Each item needs another equal item, so

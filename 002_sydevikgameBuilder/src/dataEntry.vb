@@ -22,7 +22,9 @@ Partial Public Class dataEntry
         uploadPicture(fileName, Me.PBImgRep)
     End Sub
     Protected Shared Sub uploadPicture(ByVal fileName As String, ByVal pb As Windows.Forms.PictureBox)
-        pb.Image = downSizeImg(Bitmap.FromFile(fileName), 336)
+        Using img As Image = Bitmap.FromFile(fileName)
+            pb.Image = downSizeImg(img, 336)
+        End Using
     End Sub
 
     Public Shared Function downSizeImg(ByVal img As Image, ByVal toSize As Integer) As Image
@@ -46,6 +48,7 @@ Partial Public Class dataEntry
         End If
         mstream = New System.IO.MemoryStream()
         img_.Save(mstream, System.Drawing.Imaging.ImageFormat.Jpeg)
+        If img_ IsNot img Then img_.Dispose()
         ' The returned image reads from this stream, so mstream must not be disposed.
         img_ = Image.FromStream(mstream)
 

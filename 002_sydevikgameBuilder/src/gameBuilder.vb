@@ -45,7 +45,13 @@ Public Class gameBuilder
 
         ' first we clear the panel.  Yes, we should (very carefully) be able
         ' to only update the items being removed, but this is enough for now.
+        Dim old(Me.PItems.Controls.Count - 1) As Control
+        Me.PItems.Controls.CopyTo(old, 0)
         Me.PItems.Controls.Clear()
+        ' the old delete buttons, and cards no longer in the lists, are done with
+        For Each ctrl As Control In old
+            If Not Me.m_items1.Contains(ctrl) AndAlso Not Me.m_items2.Contains(ctrl) Then ctrl.Dispose()
+        Next
 
         ' iterate through every element that we want to show.
         Dim i As Integer
@@ -98,10 +104,13 @@ Public Class gameBuilder
         ' btn.Tag is the pair index from the last rebuild; removing the same index from both lists
         ' keeps the pairs aligned, and the rebuild below gives the remaining buttons fresh tags.
         Me.PItems.Controls.Remove(Me.m_items2.Item(CType(btn.Tag, Integer)))
+        CType(Me.m_items1.Item(CType(btn.Tag, Integer)), dataEntry).Dispose()
+        CType(Me.m_items2.Item(CType(btn.Tag, Integer)), dataEntry).Dispose()
         ' remove both items from the list of items
         Me.m_items1.RemoveAt(CType(btn.Tag, Integer))
         Me.m_items2.RemoveAt(CType(btn.Tag, Integer))
         Me.PItems.Controls.Remove(btn)
+        btn.Dispose()
 
         ' allow to resort all cards and rebuild them
         Me.resetItems()
@@ -189,10 +198,12 @@ Public Class gameBuilder
                 ' The file can only be read back by a BinaryFormatter that can load the same
                 ' memoryLib types.
                 Dim b As New BinaryFormatter()
-                b.Serialize(output_stream, dcl)
-
-                ' close the stream
-                output_stream.Close()
+                Try
+                    b.Serialize(output_stream, dcl)
+                Finally
+                    ' close the stream
+                    output_stream.Close()
+                End Try
             End If
         End If
     End Sub

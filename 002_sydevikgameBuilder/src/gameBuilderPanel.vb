@@ -41,7 +41,13 @@ Partial Public Class gameBuilderPanel
     Protected Sub resetItems()
         Dim b As Button ' delete card button
 
+        Dim old(Me.PItems.Controls.Count - 1) As Control
+        Me.PItems.Controls.CopyTo(old, 0)
         Me.PItems.Controls.Clear()
+        ' the old delete buttons, and cards no longer in the lists, are done with
+        For Each ctrl As Control In old
+            If Not Me.m_items1.Contains(ctrl) AndAlso Not Me.m_items2.Contains(ctrl) Then ctrl.Dispose()
+        Next
         ' add the new things
         ' this list should be the same lenght
         Dim n As Integer
@@ -87,10 +93,13 @@ Partial Public Class gameBuilderPanel
         ' pair.
         Me.PItems.Controls.Remove(CType(Me.m_items1(ind), dataEntry))
         Me.PItems.Controls.Remove(CType(Me.m_items2(ind), dataEntry))
+        CType(Me.m_items1(ind), dataEntry).Dispose()
+        CType(Me.m_items2(ind), dataEntry).Dispose()
         m_items1.RemoveAt(ind)
         m_items2.RemoveAt(ind)
 
         Me.PItems.Controls.Remove(b)
+        b.Dispose()
         ' The rebuild shifts every later pair up one row and re-tags the buttons, so the next
         ' click finds the right index.
         Me.resetItems()
@@ -169,9 +178,11 @@ Partial Public Class gameBuilderPanel
                 ' this point cardData contains all needed info
                 ' serialize cardData!
                 Dim fich As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-                fich.Serialize(s, dtCard)
-
-                s.Close()
+                Try
+                    fich.Serialize(s, dtCard)
+                Finally
+                    s.Close()
+                End Try
             End If
         End If
     End Sub
