@@ -130,7 +130,7 @@ Public Class FMemoryMain
         LMistakes.Text = mistakes.ToString
     End Sub
     Protected Sub cardSelected(ByVal c As Card, ByVal cardNumber As Integer)
-        Dim cd As cardData = DirectCast(c.getData(), cardData)
+        Dim cd As cardData = c.getData()
         If cd.cardType = cardData.e_cardType.imgCard Then
             PBSelectedCard.Image = DirectCast(cd, cardDataPicture).image
             PBDownBorder.Location = New Point(PBDownBorder.Location.X, PBSelectedCard.Bottom)

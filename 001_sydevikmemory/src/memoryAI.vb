@@ -73,11 +73,11 @@ Public Class memoryAI : Implements IMemoryPlayer
 	Protected Sub commitToMemory(ByVal c As Card)
 		If Not m_monitorFirst.Contains(c.getData().ID) Then
 			m_monitorFirst.Add(c.getData().ID, c)
-		ElseIf CType(m_monitorFirst(c.getData().ID), Card) IsNot c Then
+		ElseIf m_monitorFirst(c.getData().ID) IsNot c Then
 			If Not m_monitorSecond.Contains(c.getData().ID) Then
 				'second time we see this card and m_monitorFirst doesn't contain it
 				m_monitorSecond.Add(c.getData().ID, c)
-			ElseIf CType(m_monitorSecond(c.getData().ID), Card) IsNot c Then
+			ElseIf m_monitorSecond(c.getData().ID) IsNot c Then
 				'we already have this card in both monitors
 				System.Diagnostics.Trace.Fail("code error")
 			End If

@@ -115,8 +115,8 @@ Partial Public Class memoryBoard
 		wid = Me.Width : hei = Me.Height
 		' Example: the 576x360 board with 16 cards gives 4 per line and 4 lines, so the width is
 		' (576 - 5*20) \ 4 = 119 and the height is (360 - 5*20) \ 4 = 65.
-		itemWidth = Math.Floor((CInt(wid) - ((cpl + 1) * ITEM_SPACE)) / cpl)
-		itemHeight = Math.Floor((CInt(hei) - ((numLines + 1) * ITEM_SPACE)) / numLines)
+		itemWidth = Math.Floor((wid - ((cpl + 1) * ITEM_SPACE)) / cpl)
+		itemHeight = Math.Floor((hei - ((numLines + 1) * ITEM_SPACE)) / numLines)
 		' Caps the height at width / 1.4 (85 for a width of 119) so cards keep a portrait-like
 		' shape.
 		If itemHeight > itemWidth / 1.4 Then itemHeight = itemWidth / 1.4
@@ -139,8 +139,8 @@ Partial Public Class memoryBoard
     Protected Sub resizeCards(ByVal cardsPerLine As Integer, ByVal numOfLines As Integer)
         Dim gameCard As Card
         Dim wid As Integer = Me.Width, hei As Integer = Me.Height
-        Dim itemWidth As Integer = Math.Floor((CInt(wid) - ((cardsPerLine + 1) * ITEM_SPACE)) / cardsPerLine)
-        Dim itemHeight As Integer = Math.Floor((CInt(hei) - ((numOfLines + 1) * ITEM_SPACE)) / numOfLines)
+        Dim itemWidth As Integer = Math.Floor((wid - ((cardsPerLine + 1) * ITEM_SPACE)) / cardsPerLine)
+        Dim itemHeight As Integer = Math.Floor((hei - ((numOfLines + 1) * ITEM_SPACE)) / numOfLines)
         For Each gameCard In Me.Controls
             gameCard.Size = New Size(itemWidth, itemHeight)
         Next

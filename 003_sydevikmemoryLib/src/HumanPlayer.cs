@@ -1,7 +1,5 @@
-#region app HumanPlayer
 namespace sydevik.memoryLib
 {
-#region app HumanPlayer.firstBlock
   /// <summary>
   /// The name is set only by the constructor; the class exposes no setter, so it stays fixed unless
   /// a subclass writes m_name.
@@ -17,7 +15,6 @@ namespace sydevik.memoryLib
     public HumanPlayer ( string name ){
       m_name = name;
     }
-    #endregion
 
     public void yourTurn (){
       return;
@@ -28,6 +25,5 @@ namespace sydevik.memoryLib
     }
   };
 };
-#endregion
 
 /* END OF FILE HumanPlayer.cs  */
