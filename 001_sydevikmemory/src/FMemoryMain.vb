@@ -7,7 +7,7 @@ Public Class FMemoryMain
     Protected m_AIPlayer As New memoryAI
     Protected m_options As gameOptions
     Protected m_turnIndicator As Image
-    Protected m_registerationMng As New RegistrationMng
+    Protected m_registrationMng As New RegistrationMng
 
     Public Sub New()
         MyBase.New()
@@ -30,21 +30,21 @@ Public Class FMemoryMain
             OpenFileDialog.InitialDirectory = Path.GetDirectoryName(OpenFileDialog.FileName)
 
             Dim deckStream As Stream = OpenFileDialog.OpenFile()
-            Dim serializeb As New BinaryFormatter
-            serializeb.Binder = New deckBinder
-            Dim cardData As cardDataCollection = Nothing
+            Dim formatter As New BinaryFormatter
+            formatter.Binder = New deckBinder
+            Dim deck As cardDataCollection = Nothing
             Try
-                cardData = CType(serializeb.Deserialize(deckStream), cardDataCollection)
+                deck = CType(formatter.Deserialize(deckStream), cardDataCollection)
             Catch ex As Exception
                 ' a file that is not a deck, or holds other types than a deck's, is not valid data
             Finally
                 deckStream.Close()
             End Try
 
-            If cardData IsNot Nothing AndAlso sydevik.memory.memoryBoard.isValid(cardData.items) Then
-                MemoryBoard1.init(cardData.items, m_options)
-                LName.Text = cardData.name
-                LDescription.Text = cardData.description
+            If deck IsNot Nothing AndAlso sydevik.memory.memoryBoard.isValid(deck.items) Then
+                MemoryBoard1.init(deck.items, m_options)
+                LName.Text = deck.name
+                LDescription.Text = deck.description
             Else
                 MsgBox("Error: data not valid", MsgBoxStyle.Critical)
             End If
@@ -94,10 +94,10 @@ Public Class FMemoryMain
         End If
         LUserMsgs.Refresh()
     End Sub
-    Protected Sub scoreUpdated(ByVal palyerNum As Integer, ByVal playerName As String, ByVal score As Integer)
+    Protected Sub scoreUpdated(ByVal playerNum As Integer, ByVal playerName As String, ByVal score As Integer)
         Dim lblScore As Label
         Dim pb As PictureBox
-        Select Case palyerNum
+        Select Case playerNum
             Case 0
                 lblScore = LPlayer1Score
                 pb = PBPlayer1
@@ -227,7 +227,7 @@ Public Class FMemoryMain
     End Sub
 
     Private Sub MIBuildCardDeck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIBuildCardDeck.Click
-        If m_registerationMng.isRegistered = "" Then
+        If m_registrationMng.isRegistered = "" Then
             Dim f As New gameBuilder.gameBuilder
             f.ShowDialog(Me)
         Else
@@ -238,7 +238,7 @@ Public Class FMemoryMain
 
     Private Sub MIRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIRegister.Click
         Dim f As New FRegister
-        f.init(m_registerationMng)
+        f.init(m_registrationMng)
         f.ShowDialog(Me)
     End Sub
 

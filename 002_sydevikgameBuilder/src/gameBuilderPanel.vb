@@ -168,18 +168,18 @@ Partial Public Class gameBuilderPanel
                     End If
                 Next
 
-                Dim dtCard As New memoryLib.cardDataCollection
+                Dim deck As New memoryLib.cardDataCollection
 
-                dtCard.name = Me.TBName.Text
-                dtCard.description = Me.TBDescription.Text
-                dtCard.items = itemList
+                deck.name = Me.TBName.Text
+                deck.description = Me.TBDescription.Text
+                deck.items = itemList
 
 
-                ' this point cardData contains all needed info
-                ' serialize cardData!
-                Dim fich As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                ' at this point the deck contains all needed info
+                ' serialize the deck!
+                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
                 Try
-                    fich.Serialize(s, dtCard)
+                    formatter.Serialize(s, deck)
                 Finally
                     s.Close()
                 End Try
